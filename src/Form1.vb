@@ -7,7 +7,7 @@ Partial Public Class Form1
     Dim passing As String
     Dim Authorizedclose As String
 
-    Private Sub FormLoad(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub FormLoad(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
 
         If My.Settings.Password = "" And My.Settings.ProtectionRate = "" And My.Settings.TypeOfProtection = "" And My.Computer.FileSystem.FileExists(Application.StartupPath + "\maindata") = False And My.Computer.FileSystem.FileExists(Application.StartupPath + "\data1") = False And My.Computer.FileSystem.FileExists(Application.StartupPath + "\data2") = False Then
